@@ -81,9 +81,9 @@ Public NotInheritable Class FileStructure
                         ' non-numeric id or a repeated id.
                         Dim ary As String() = values.Split(CChar(","))
                         If j <= 7 Then
-                            dic(0).Add(New KeyValuePair(Of Integer, String)(CInt(ary(0)), ary(1)))
+                            dic(0).Add(CInt(ary(0)), ary(1))
                         Else
-                            dic(1).Add(New KeyValuePair(Of Integer, String)(CInt(ary(0)), ary(1)))
+                            dic(1).Add(CInt(ary(0)), ary(1))
                         End If
                         j += 1
                     End If
@@ -95,25 +95,24 @@ Public NotInheritable Class FileStructure
     End Function
 
     Public Shared Function InitLucks(LuckList As String) As Dictionary(Of Integer, String)
-        Dim dic As IDictionary(Of Integer, String) = New Dictionary(Of Integer, String)
+        Dim dic As New Dictionary(Of Integer, String)
         Using fs As New FileStream(LuckList, FileMode.Open)
             Using reader As New StreamReader(fs, Encoding.UTF8)
                 While Not reader.EndOfStream
                     Dim values As String = reader.ReadLine
                     If Trim(values) <> vbNullString Then
                         Dim ary As String() = values.Split(CChar(","))
-                        dic.Add(New KeyValuePair(Of Integer, String)(CInt(ary(0)), ary(1)))
+                        dic.Add(CInt(ary(0)), ary(1))
                     End If
                 End While
             End Using
         End Using
 
-        ' The cast holds because dic is always created as a Dictionary.
-        Return CType(dic, Dictionary(Of Integer, String))
+        Return dic
     End Function
 
     Public Shared Function InitLucks(LuckList As String, ByRef Upgrades As Dictionary(Of Integer, List(Of Integer))) As Dictionary(Of Integer, String)
-        Dim dic As IDictionary(Of Integer, String) = New Dictionary(Of Integer, String)
+        Dim dic As New Dictionary(Of Integer, String)
         Using fs As New FileStream(LuckList, FileMode.Open)
             Using reader As New StreamReader(fs, Encoding.UTF8)
                 Dim i As Integer = 1
@@ -130,13 +129,13 @@ Public NotInheritable Class FileStructure
                             Dim ups As New List(Of Integer)
                             For Each s As String In ary
                                 Dim ss As String() = s.Split(CChar(","))
-                                dic.Add(New KeyValuePair(Of Integer, String)(CInt(ss(0)), ss(1)))
+                                dic.Add(CInt(ss(0)), ss(1))
                                 ups.Add(CInt(ss(0)))
                             Next
                             Upgrades.Add(i, ups)
                         Else
                             Dim ary As String() = values.Split(CChar(","))
-                            dic.Add(New KeyValuePair(Of Integer, String)(CInt(ary(0)), ary(1)))
+                            dic.Add(CInt(ary(0)), ary(1))
                         End If
                     End If
                     ' Counted outside the blank check, so each group's key is its 1-based line
@@ -146,7 +145,7 @@ Public NotInheritable Class FileStructure
             End Using
         End Using
 
-        Return CType(dic, Dictionary(Of Integer, String))
+        Return dic
     End Function
 
     Public Shared Function GetDataObfFilename(DataType As FileNames) As String
