@@ -63,8 +63,7 @@ Public NotInheritable Class FileStructure
     ''' later line to index 1.
     ''' </summary>
     Public Shared Function InitTrails(LuckList As String) As IDictionary(Of Integer, String)()
-        Dim dic() As IDictionary(Of Integer, String) = Nothing
-        Array.Resize(dic, 2)
+        Dim dic(1) As IDictionary(Of Integer, String)
         dic(0) = New Dictionary(Of Integer, String)
         dic(1) = New Dictionary(Of Integer, String)
         Dim j As Integer = 1
